@@ -126,11 +126,11 @@ Partial Public Class Form1
                 i = CInt(Strings.Right(NamLst(j, 0), 1)) Mod 2
                 Select Case i
                     Case 0
-                        PictureBox2.Load(Aname & "\Personen\Vorschau\" & NamLst(j, 0) & "\" & NamLst(j, 0) & ".jpg")
+                        PictureBox2.Load(Replace(Aname & "\Personen\Vorschau\" & NamLst(j, 0) & "\" & NamLst(j, 0) & ".jpg", "\", "/"))
                         PictureBox2.Visible = True
                         PictureBox2.Refresh()
                     Case 1
-                        PictureBox1.Load(Aname & "\Personen\Vorschau\" & NamLst(j, 0) & "\" & NamLst(j, 0) & ".jpg")
+                        PictureBox1.Load(Replace(Aname & "\Personen\Vorschau\" & NamLst(j, 0) & "\" & NamLst(j, 0) & ".jpg", "\", "/"))
                         PictureBox1.Visible = True
                         PictureBox1.Refresh()
                 End Select
@@ -264,11 +264,11 @@ sps:    'Namen in sp vorhanden
                     i = CInt(Strings.Right(NamLst(p, 0), 1)) Mod 2
                     Select Case i
                         Case 0
-                            PictureBox2.Load(Aname & "\Personen\Vorschau\" & NamLst(p, 0) & "\" & NamLst(p, 0) & ".jpg")
+                            PictureBox2.Load(Replace(Aname & "\Personen\Vorschau\" & NamLst(p, 0) & "\" & NamLst(p, 0) & ".jpg", "\", "/"))
                             PictureBox2.Visible = True
                             PictureBox2.Refresh()
                         Case 1
-                            PictureBox1.Load(Aname & "\Personen\Vorschau\" & NamLst(p, 0) & "\" & NamLst(p, 0) & ".jpg")
+                            PictureBox1.Load(Replace(Aname & "\Personen\Vorschau\" & NamLst(p, 0) & "\" & NamLst(p, 0) & ".jpg", "\", "/"))
                             PictureBox1.Visible = True
                             PictureBox1.Refresh()
                     End Select
@@ -318,11 +318,11 @@ sps:    'Namen in sp vorhanden
                     i = CInt(Strings.Right(NamLst(u, 0), 1)) Mod 2
                     Select Case i
                         Case 0
-                            PictureBox2.Load(Aname & "\Personen\Vorschau\" & NamLst(u, 0) & "\" & NamLst(u, 0) & ".jpg")
+                            PictureBox2.Load(Replace(Aname & "\Personen\Vorschau\" & NamLst(u, 0) & "\" & NamLst(u, 0) & ".jpg", "\", "/"))
                             PictureBox2.Visible = True
                             PictureBox2.Refresh()
                         Case 1
-                            PictureBox1.Load(Aname & "\Personen\Vorschau\" & NamLst(u, 0) & "\" & NamLst(u, 0) & ".jpg")
+                            PictureBox1.Load(Replace(Aname & "\Personen\Vorschau\" & NamLst(u, 0) & "\" & NamLst(u, 0) & ".jpg", "\", "/"))
                             PictureBox1.Visible = True
                             PictureBox1.Refresh()
                     End Select

@@ -84,11 +84,11 @@ Partial Public Class Form1
                         i = CInt(Strings.Right(SelPer, 1)) Mod 2
                         Select Case i
                             Case 0
-                                PictureBox2.Load(Aname & "\Personen\Vorschau\" & SelPer & "\" & SelPer & ".jpg")
+                                PictureBox2.Load(Replace(Aname & "\Personen\Vorschau\" & SelPer & "\" & SelPer & ".jpg", "\", "/"))
                                 PictureBox2.Visible = True
                                 PictureBox2.Refresh()
                             Case 1
-                                PictureBox1.Load(Aname & "\Personen\Vorschau\" & SelPer & "\" & SelPer & ".jpg")
+                                PictureBox1.Load(Replace(Aname & "\Personen\Vorschau\" & SelPer & "\" & SelPer & ".jpg", "\", "/"))
                                 PictureBox1.Visible = True
                                 PictureBox1.Refresh()
                         End Select
@@ -152,7 +152,7 @@ Partial Public Class Form1
                             ' Once reached, On Error Resume Next stays in force for the rest of
                             ' this function, so later errors in any loop pass are passed over.
                             On Error Resume Next
-                            PictureBox4.Load(Aname & "\Dokumente\Doku\" & SelPer & "\" & DLst(dok, 1))
+                            PictureBox4.Load(Replace(Aname & "\Dokumente\Doku\" & SelPer & "\" & DLst(dok, 1), "\", "/"))
                             PictureBox4.Visible = True
                             PictureBox4.Refresh()
 
@@ -174,7 +174,7 @@ Partial Public Class Form1
                             Erg2 = Strings.Left(DLst(dok, 1), Len(DLst(dok, 1)) - 3) & "jpg"
                             Erg3 = Aname & "\Dokumente\Vorschau\" & SelPer & "\" & Erg2
                             If Dir(Erg3, vbNormal) > "" Then
-                                PictureBox4.Load(Erg3)
+                                PictureBox4.Load(Replace(Erg3, "\", "/"))
                                 PictureBox4.Visible = True
                                 PictureBox4.Refresh()
                                 PrintLine(idat, "<br><a href=" & Chr(34) & "../Doku/" & SelPer & "/" & DLst(dok, 1) & Chr(34) & ">")

@@ -11,6 +11,11 @@ Partial Public Class Form1
     Public am As String
     Public pi As String
     Public gi As String
+    Public il, go, so, vn, nn, av, pv, pm, se, be, mi, ag, pg, ki, ak, pk, hd As String
+    Public Bname As String
+    Public Sebild As Boolean
+    Public partmax, hdmax As Integer
+    Public PartLst(,) As String
     ' Entries are nnnnnnnnn  or   ;   separated
     ' entries nnnnnnnnnn   or  ;   separated
     Public Eltern() As String
@@ -56,16 +61,16 @@ Partial Public Class Form1
 
         Meldg = Dir(Aname & "\Personen\Vorschau\" & Person1 & "\" & Person1 & ".jpg")
         If Meldg > "" Then
-            PictureBox1.Load(Aname & "\Personen\Vorschau\" & Person1 & "\" & Person1 & ".jpg")
+            PictureBox1.Load(Replace(Aname & "\Personen\Vorschau\" & Person1 & "\" & Person1 & ".jpg", "\", "/"))
         Else
             ' The last digit of the id picks the symbol. For example, an id ending in 7 gives 7
             ' Mod 2 = 1, the male symbol, and one ending in 4 gives 0, the female symbol.
             i = CInt(Strings.Right(Person1, 1)) Mod 2
             Select Case i
                 Case 0 ' Frauensymbol
-                    PictureBox1.Load(Aname & "\Personen\Vorschau\200000002\200000002.jpg")
+                    PictureBox1.Load(Replace(Aname & "\Personen\Vorschau\200000002\200000002.jpg", "\", "/"))
                 Case 1 'Männersymbol
-                    PictureBox1.Load(Aname & "\Personen\Vorschau\200000001\200000001.jpg")
+                    PictureBox1.Load(Replace(Aname & "\Personen\Vorschau\200000001\200000001.jpg", "\", "/"))
             End Select
         End If
         PictureBox1.Refresh()
@@ -83,16 +88,16 @@ Partial Public Class Form1
             Meldg = Dir(Aname & "\Personen\Vorschau\" & Erg1 & "\" & Erg1 & ".jpg")
             PictureBox2.Visible = True
             If Meldg > "" Then
-                PictureBox2.Load(Aname & "\Personen\Vorschau\" & Erg1 & "\" & Erg1 & ".jpg")
+                PictureBox2.Load(Replace(Aname & "\Personen\Vorschau\" & Erg1 & "\" & Erg1 & ".jpg", "\", "/"))
 
             Else
                 On Error Resume Next
                 i = CInt(Strings.Right(Erg1, 1)) Mod 2
                 Select Case i
                     Case 0 ' Frauensymbol
-                        PictureBox2.Load(Aname & "\Personen\Vorschau\200000002\200000002.jpg")
+                        PictureBox2.Load(Replace(Aname & "\Personen\Vorschau\200000002\200000002.jpg", "\", "/"))
                     Case 1 ' Männersymbol
-                        PictureBox2.Load(Aname & "\Personen\Vorschau\200000001\200000001.jpg")
+                        PictureBox2.Load(Replace(Aname & "\Personen\Vorschau\200000001\200000001.jpg", "\", "/"))
                     Case Else
                         PictureBox2.Visible = False
                 End Select
@@ -176,7 +181,7 @@ Partial Public Class Form1
 
         If Meldg > "" Then
             PictureBox2.Visible = True
-            PictureBox2.Load(Aname + "\Personen\Vorschau\" + Person2 + "\" + Person2 + ".jpg")
+            PictureBox2.Load(Replace(Aname + "\Personen\Vorschau\" + Person2 + "\" + Person2 + ".jpg", "\", "/"))
 
             PictureBox2.Refresh()
         Else
@@ -185,9 +190,9 @@ Partial Public Class Form1
             i = CInt(Strings.Right(Person2, 1)) Mod 2
             Select Case i
                 Case 0 ' Frauensymbol
-                    PictureBox2.Load(Aname & "\Personen\Vorschau\200000002\200000002.jpg")
+                    PictureBox2.Load(Replace(Aname & "\Personen\Vorschau\200000002\200000002.jpg", "\", "/"))
                 Case 1
-                    PictureBox2.Load(Aname & "\Personen\Vorschau\200000001\200000001.jpg")
+                    PictureBox2.Load(Replace(Aname & "\Personen\Vorschau\200000001\200000001.jpg", "\", "/"))
                 Case Else
                     PictureBox1.Visible = False
             End Select
@@ -282,7 +287,7 @@ Partial Public Class Form1
                 Label5.Text = "1. gemeinsamer Ahn: " & HolNam(Erg1) & "!"
                 If Dir(Aname & "\Personen\Vorschau\" & Erg1 & "\" & Erg1 & ".jpg") > "" Then
                     PictureBox4.Visible = True
-                    PictureBox4.Load(Aname & "\Personen\Vorschau\" & Erg1 & "\" & Erg1 & ".jpg")
+                    PictureBox4.Load(Replace(Aname & "\Personen\Vorschau\" & Erg1 & "\" & Erg1 & ".jpg", "\", "/"))
                 End If
             Case 2
                 ' Erg2 is named first here, while PictureBox4 shows Erg1 and PictureBox5 shows
@@ -290,17 +295,17 @@ Partial Public Class Form1
                 Label5.Text = "1. Ahnenpaar: " & HolNam(Erg2) & " und " & HolNam(Erg1) & "!"
                 If Dir(Aname & "\Personen\Vorschau\" & Erg1 & "\" & Erg1 & ".jpg") > "" Then
                     PictureBox4.Visible = True
-                    PictureBox4.Load(Aname & "\Personen\Vorschau\" & Erg1 & "\" & Erg1 & ".jpg")
+                    PictureBox4.Load(Replace(Aname & "\Personen\Vorschau\" & Erg1 & "\" & Erg1 & ".jpg", "\", "/"))
                 End If
                 If Dir(Aname & "\Personen\Vorschau\" & Erg2 & "\" & Erg2 & ".jpg") > "" Then
                     PictureBox5.Visible = True
-                    PictureBox5.Load(Aname & "\Personen\Vorschau\" & Erg2 & "\" & Erg2 & ".jpg")
+                    PictureBox5.Load(Replace(Aname & "\Personen\Vorschau\" & Erg2 & "\" & Erg2 & ".jpg", "\", "/"))
                 End If
             Case 3
                 Label5.Text = HolNam(Person2) & " ist ein Ahn von " & HolNam(Person1) & "!"
                 If Dir(Aname & "\Personen\Vorschau\" & Person2 & "\" & Person2 & ".jpg") > "" Then
                     PictureBox5.Visible = True
-                    PictureBox5.Load(Aname & "\Personen\Vorschau\" & Person2 & "\" & Person2 & ".jpg")
+                    PictureBox5.Load(Replace(Aname & "\Personen\Vorschau\" & Person2 & "\" & Person2 & ".jpg", "\", "/"))
                 End If
         End Select
         ButtonsOn(True)

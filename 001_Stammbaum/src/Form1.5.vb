@@ -62,11 +62,11 @@ Partial Public Class Form1
                         i = CInt(Strings.Right(Person2, 1)) Mod 2
                         Select Case i
                             Case 0
-                                PictureBox2.Load(Aname & "\Personen\Vorschau\" & Person2 & "\" & Person2 & ".jpg")
+                                PictureBox2.Load(Replace(Aname & "\Personen\Vorschau\" & Person2 & "\" & Person2 & ".jpg", "\", "/"))
                                 PictureBox2.Visible = True
                                 PictureBox2.Refresh()
                             Case 1
-                                PictureBox1.Load(Aname & "\Personen\Vorschau\" & Person2 & "\" & Person2 & ".jpg")
+                                PictureBox1.Load(Replace(Aname & "\Personen\Vorschau\" & Person2 & "\" & Person2 & ".jpg", "\", "/"))
                                 PictureBox1.Visible = True
                                 PictureBox1.Refresh()
                         End Select
@@ -166,11 +166,11 @@ Partial Public Class Form1
                         i = CInt(Strings.Right(Person2, 1)) Mod 2
                         Select Case i
                             Case 0
-                                PictureBox2.Load(Aname & "\Personen\Vorschau\" & Person2 & "\" & Person2 & ".jpg")
+                                PictureBox2.Load(Replace(Aname & "\Personen\Vorschau\" & Person2 & "\" & Person2 & ".jpg", "\", "/"))
                                 PictureBox2.Visible = True
                                 PictureBox2.Refresh()
                             Case 1
-                                PictureBox1.Load(Aname & "\Personen\Vorschau\" & Person2 & "\" & Person2 & ".jpg")
+                                PictureBox1.Load(Replace(Aname & "\Personen\Vorschau\" & Person2 & "\" & Person2 & ".jpg", "\", "/"))
                                 PictureBox1.Visible = True
                                 PictureBox1.Refresh()
                         End Select

@@ -39,6 +39,11 @@ Partial Public Class Form1
         Dim Drvname As String
 
         NL = vbCrLf
+        va = ";va=" : mu = ";mu=" : pi = ";pi=" : gi = ";gi=" : il = ";il=" : go = ";go=" : so = ";so="
+        st = ";st=" : gn = ";gn=" : td = ";td=" : vn = ";vn=" : nn = ";nn=" : av = ";av=" : pv = ";pv="
+        am = ";am=" : pm = ";pm=" : se = ";se=" : be = ";be=" : mi = ";mi=" : ag = ";ag=" : pg = ";pg="
+        ki = ";ki=" : ak = ";ak=" : pk = ";pk=" : hd = ";hd=" : br = "<br>"
+        jahrunt = 1 : jahrobe = Now.Year
         arcis = False : disc = False
         ListBox4.Visible = False
         ListBox4.Enabled = False

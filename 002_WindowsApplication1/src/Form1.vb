@@ -148,10 +148,10 @@ Public Class Form1
                 (Startpfad, FileIO.SearchOption.SearchAllSubDirectories, "*.txt")
                 ' Only .txt files inside a "\Daten\" folder count, and any path containing
                 ' "Hinweis" is skipped.
-                If InStr(StName, "\Daten\") > 0 And _
+                If InStr(Replace(StName, "/", "\"), "\Daten\") > 0 And _
                     InStr(StName, "Hinweis") = 0 Then
                     'In Liste packen:
-                    ListBox1.Items.Add(StName)
+                    ListBox1.Items.Add(Replace(StName, "/", "\"))
                 End If
             Next
             If ListBox1.Items.Count > 0 Then Exit Do
@@ -228,10 +228,10 @@ Public Class Form1
             'Personenliste-Programm:
             For Each StName As String In My.Computer.FileSystem.GetFiles _
                 (Startpfad, FileIO.SearchOption.SearchAllSubDirectories, "*.txt")
-                If InStr(StName, "\Daten\") > 0 And _
+                If InStr(Replace(StName, "/", "\"), "\Daten\") > 0 And _
                     InStr(StName, "Hinweis") = 0 Then
                     'In Liste packen:
-                    ListBox1.Items.Add(StName)
+                    ListBox1.Items.Add(Replace(StName, "/", "\"))
                 End If
             Next
             If ListBox1.Items.Count > 0 Then

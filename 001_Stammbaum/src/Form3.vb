@@ -1,0 +1,13 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Public Class Form3
+    Inherits System.Windows.Forms.Form
+
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.SuspendLayout()
+        Me.Name = "Form3"
+        Me.Text = "Datenblatt"
+        Me.ResumeLayout(False)
+    End Sub
+
+End Class
