@@ -93,7 +93,7 @@ Public Class GeburtstageTests
 
     <Fact>
     Public Sub Kalender_SchreibtSeiteMitLinkUndVorschau()
-        Dim log As String = Explorer()
+        Dim log As String = Explorer(Basis & "/explorer")
         Oeffne()
         Element(Of Button)(F, "Button2").PerformClick()
         Dim seite As String = File.ReadAllText(Haupt & "/Geburtstagskalender-.htm")
@@ -104,7 +104,7 @@ Public Class GeburtstageTests
 
     <Fact>
     Public Sub Kalender_OhneBildlinkUndOhneVorschau()
-        Explorer()
+        Explorer(Basis & "/explorer")
         Element(Of CheckBox)(F, "CheckBox2").Checked = False
         Element(Of TextBox)(F, "TextBox3").Text = "Kalender"
         Oeffne()

@@ -82,24 +82,27 @@ Public Module Hilfe
     End Sub
 
     ''' <summary>
-    ''' Points SystemRoot at a folder whose explorer.exe appends its arguments to a log, and returns
+    ''' Points SystemRoot at folder d, whose explorer.exe appends its arguments to a log, and returns
     ''' the log's path.
     ''' </summary>
-    Public Function Explorer() As String
-        Dim d As String = NeuerOrdner()
+    Public Function Explorer(ByVal d As String) As String
+        Directory.CreateDirectory(d)
         File.WriteAllText(d & "/explorer.exe", "#!/bin/sh" & vbLf & "printf '%s\n' ""$*"" >> """ & d & "/aufrufe.log""" & vbLf)
         Process.Start("chmod", "+x " & d & "/explorer.exe").WaitForExit()
         Environment.SetEnvironmentVariable("SystemRoot", d)
         Return d & "/aufrufe.log"
     End Function
 
-    ''' <summary>What explorer.exe was asked to open, with "\" as "/"; waits for Shell's process.</summary>
-    Public Function Aufrufe(ByVal log As String) As String
+    ''' <summary>
+    ''' What explorer.exe was asked to open, a line a call, with "\" as "/"; waits up to five
+    ''' seconds for that many calls from Shell's processes.
+    ''' </summary>
+    Public Function Aufrufe(ByVal log As String, Optional ByVal anzahl As Integer = 1) As String
         For k As Integer = 1 To 50
-            If File.Exists(log) Then Return File.ReadAllText(log).Replace("\", "/")
+            If File.Exists(log) AndAlso File.ReadAllLines(log).Length >= anzahl Then Exit For
             Threading.Thread.Sleep(100)
         Next
-        Return ""
+        Return If(File.Exists(log), File.ReadAllText(log).Replace("\", "/"), "")
     End Function
 
 End Module

@@ -17,7 +17,7 @@ Partial Public Class Form1
         Fname = Aname + "\Personen\Beschreibung\" + B11 + ".htm"
         Tname = Environ("TEMP") + "\" + B11 + ".tmp"
 
-        If Dir(Tname) > "" Then Kill(Fname)
+        If Dir(Tname) > "" Then Kill(Tname)
 
         ' There is no early exit between opening and FileClose, so the file number is always
         ' released.
