@@ -4,10 +4,8 @@ Public Class Form2
 
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.SuspendLayout()
         Me.Name = "Form2"
         Me.Text = "Familienalbum"
-        Me.ResumeLayout(False)
     End Sub
 
 End Class

@@ -4,10 +4,8 @@ Public Class Form3
 
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.SuspendLayout()
         Me.Name = "Form3"
         Me.Text = "Datenblatt"
-        Me.ResumeLayout(False)
     End Sub
 
 End Class
