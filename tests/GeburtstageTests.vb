@@ -97,7 +97,7 @@ Public Class GeburtstageTests
         Oeffne()
         Element(Of Button)(F, "Button2").PerformClick()
         Dim seite As String = File.ReadAllText(Haupt & "/Geburtstagskalender-.htm")
-        Assert.Equal(366, (seite.Length - seite.Replace("<tr>", "").Length) \ 4)
+        Assert.Equal(366, Anzahl(seite, "<tr>"))
         Assert.Contains("<a href=""StammA/Personen/Beschreibung/198503152.htm"">" & vbCrLf & "<b>1985 Erika Muster<br><img src=""./StammA/Personen/Vorschau/198503152/198503152.jpg""", seite)
         Assert.Contains(Haupt & "/Geburtstagskalender-.htm", Aufrufe(log))
     End Sub

@@ -34,6 +34,11 @@ Public Module Hilfe
         lb.SelectedIndex = k
     End Sub
 
+    ''' <summary>How often teil stands in text.</summary>
+    Public Function Anzahl(ByVal text As String, ByVal teil As String) As Integer
+        Return (text.Length - text.Replace(teil, "").Length) \ teil.Length
+    End Function
+
     Public Function NeuerOrdner() As String
         Dim d As String = Path.Combine(Path.GetTempPath(), "sbtest-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(d)

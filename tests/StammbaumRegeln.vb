@@ -93,7 +93,7 @@ Public Class StammbaumRegeln
         Bild(Baum.Stamm & "/Dokumente/Doku/196001011/d6.jpg")
         Assert.Equal(6, Ruf(B.F, "DokKat", "196001011"))
         Dim seite As String = B.Seite("Dokumente/Sammlung/196001011.htm")
-        Assert.Equal(1, (seite.Length - seite.Replace("</tr><tr>", "").Length) \ 9)
+        Assert.Equal(1, Anzahl(seite, "</tr><tr>"))
         Assert.Equal(0, Ruf(B.F, "DokKat", "190002022"))
     End Sub
 

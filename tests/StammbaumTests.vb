@@ -75,7 +75,7 @@ Public Class StammbaumTests
         B.Personen("Ur, Uwe")
         B.Knopf("Button1").PerformClick()
         Dim seite As String = B.Seite("Personen/Stammbaum/200001021.htm")
-        Assert.Equal(6, (seite.Length - seite.Replace("<table", "").Length) \ 6)
+        Assert.Equal(6, Anzahl(seite, "<table"))
         Assert.Contains("<a href=""../Beschreibung/197501021.htm"">Toni Ur</a>", seite)
         Assert.Contains("O<br>t<br>t<br>o<br> <br>U<br>r", seite)
         Assert.Contains("/e," & Baum.Stamm & "/Personen/Stammbaum/200001021.htm", Aufrufe(B.Log))
