@@ -21,7 +21,7 @@ Public Class Baum
                  "200001021;Ur, Uwe;va=197501021",
                  "190001011;Alt, Adam;ki=192001011/192203052",
                  "190105052;Alt, Eva;gn=Berg;ki=192001011/192203052",
-                 "190002022;Pflege, Pia;go=Ulm",
+                 "190002022;Pflege, Pia;go=Ulm;pk=196001011/196001021/196001031/196001041/196001051/196001061/196001071/196001081/196001091/196001101/196001111/196001121/196001131/196001141/196001151/196001161/196001171",
                  "192001011;Alt, Bernd;go=Köln;td=19200110;st=1990;va=190001011;mu=190105052;av=187501021;pm=190002022;",
                  "gi=192203052;pi=192106062;hd=19450610;ki=195001011/194801012",
                  "192203052;Alt, Clara;va=190001011;mu=190105052;gi=192001011;ki=195203072",
@@ -40,7 +40,7 @@ Public Class Baum
         Directory.CreateDirectory(Stamm & "/Personen/Stammbaum")
         Directory.CreateDirectory(Stamm & "/Personen/Beschreibung")
         Directory.CreateDirectory(Stamm & "/Zeichen")
-        For Each nr As String In {"33", "34", "35"}
+        For Each nr As String In {"01", "33", "34", "35"}
             File.WriteAllText(Stamm & "/Zeichen/" & nr & "1020.png", "")
         Next
         ExifBild(Stamm & "/Dokumente/Doku/195001011/brief.jpg", 640, 480)

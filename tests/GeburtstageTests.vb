@@ -20,7 +20,8 @@ Public Class GeburtstageTests
                  (Jahr - 18) & "02021;Mittel, Max;go=B",
                  (Jahr - 30) & "02031;Reif, Rolf;go=C",
                  (Jahr - 31) & "02041;Alt, Anton;go=D",
-                 (Jahr - 20) & "02052;Tot, Tina;st=2020")
+                 "198807070;Ohne, Otto",
+                 (Jahr - 20) & "02052;Tot, Tina;st=2020;")
         Schreibe(Haupt & "/StammA/Daten/Hinweis.txt", "nur ein Hinweis")
         Schreibe(Haupt & "/StammA/Personen/notiz.txt", "keine Daten")
         Bild(Haupt & "/StammA/Personen/Vorschau/198503152/198503152.jpg")
@@ -58,6 +59,7 @@ Public Class GeburtstageTests
         Assert.Equal("0101", F.JLst(1, 0))
         Assert.Equal(tage(New Date(Jahr, 1, 1).DayOfWeek) & "  1. Jan.", F.JLst(1, 1))
         Assert.Equal("0229", F.JLst(60, 0))
+        Assert.Equal(tage(New Date(Jahr, 3, 1).DayOfWeek) & "  1. Mrz.", F.JLst(61, 1))
         Assert.Equal("1231", F.JLst(366, 0))
         Assert.Equal({Datei}, Eintraege(Liste))
         Assert.Equal("Starte durch Klick auf die Datenquelle in der Liste.", Element(Of Label)(F, "Label1").Text)
@@ -73,7 +75,12 @@ Public Class GeburtstageTests
         Assert.EndsWith("1. Jan.  1950 Hans Muster †", z(2))
         Assert.EndsWith("15. Mrz.  1985 Erika Muster", z(76))
         Assert.EndsWith("31. Dez.  1970 Eva Ende", z(367))
+        Assert.EndsWith("7. Jul.  1988 Otto Ohne", z(190))
+        Assert.EndsWith((Jahr - 20) & " Tina Tot †", z(37))
         Assert.DoesNotContain(z, Function(s) s.Contains("Fehler") Or s.Contains("Null"))
+        Liste.SelectedIndex = 10
+        Klick(F, "Listbox1_Click")
+        Assert.Equal(z, Eintraege(Liste))
     End Sub
 
     <Fact>
@@ -94,6 +101,8 @@ Public Class GeburtstageTests
     <Fact>
     Public Sub Kalender_SchreibtSeiteMitLinkUndVorschau()
         Dim log As String = Explorer(Basis & "/explorer")
+        Element(Of Button)(F, "Button2").PerformClick()
+        Assert.False(File.Exists("/Geburtstagskalender-.htm"))
         Oeffne()
         Element(Of Button)(F, "Button2").PerformClick()
         Dim seite As String = File.ReadAllText(Haupt & "/Geburtstagskalender-.htm")
@@ -113,6 +122,19 @@ Public Class GeburtstageTests
         Assert.DoesNotContain("<a href", seite)
         Assert.Contains("<b>1950 Hans Muster †</b></td>", seite)
         Assert.Contains("<b>1985 Erika Muster<br><img", seite)
+    End Sub
+
+    <Fact>
+    Public Sub DatendateiOhneStammbaumOrdner_NimmtOrdnerUeberDemBaum()
+        Schreibe(Basis & "/Familie/StammB/Daten/B.txt", "198503152;Muster, Erika;go=Berlin")
+        Environment.CurrentDirectory = Basis & "/Familie"
+        Using G As New WindowsApplication1.Form1()
+            G.Show()
+            Element(Of ListBox)(G, "ListBox1").SelectedIndex = 0
+            Klick(G, "Listbox1_Click")
+            Assert.Equal(Replace(Basis, "/", "\") & "\Familie", G.HDir)
+            Assert.Equal("StammB", G.Stammx)
+        End Using
     End Sub
 
     <Fact>

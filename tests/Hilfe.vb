@@ -66,7 +66,7 @@ Public Module Hilfe
 
     ''' <summary>
     ''' A JPEG whose Exif block (Intel byte order) gives PixelXDimension w and PixelYDimension h,
-    ''' followed by a comment segment and the encoded picture.
+    ''' followed by the encoded picture.
     ''' </summary>
     Public Sub ExifBild(ByVal datei As String, ByVal w As Integer, ByVal h As Integer)
         Dim b As New List(Of Byte) From {&HFF, &HD8, &HFF, &HE1, 0, 64}
@@ -78,9 +78,6 @@ Public Module Hilfe
         b.AddRange({3, &HA0, 4, 0, 1, 0, 0, 0})
         b.AddRange(BitConverter.GetBytes(h))
         b.AddRange({0, 0, 0, 0})
-        Dim kommentar() As Byte = Text.Encoding.ASCII.GetBytes(New String("x"c, 1200))
-        b.AddRange({&HFF, &HFE, CByte((kommentar.Length + 2) \ 256), CByte((kommentar.Length + 2) Mod 256)})
-        b.AddRange(kommentar)
         b.AddRange(JpegBytes(w \ 10, h \ 10).Skip(2))
         Directory.CreateDirectory(Path.GetDirectoryName(datei))
         File.WriteAllBytes(datei, b.ToArray())

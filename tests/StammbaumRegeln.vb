@@ -31,6 +31,8 @@ Public Class StammbaumRegeln
         Assert.Equal("Ulm", B.F.Multi(1))
         Assert.Equal(0, B.F.HolMul("190002022", ";ki="))
         Assert.Equal("0", B.F.Multi(0))
+        Assert.Equal(17, B.F.HolMul("190002022", ";pk="))
+        Assert.Equal({"196001011", "196001171"}, {B.F.Multi(1), B.F.Multi(17)})
         Assert.Equal(2, B.F.anz("192001011", ";ki="))
         Assert.Equal(1, B.F.anz("192001011", ";gi="))
         Assert.Equal(0, B.F.anz("192106062", ";gn="))
@@ -110,7 +112,7 @@ Public Class StammbaumRegeln
         B.Oeffne()
         Assert.Equal("A<br>b", Ruf(B.F, "VerTex", "Ab", 1))
         ReDim B.F.SZei(97, 2)
-        B.F.SZei(1, 1) = "60"
+        B.F.szmax = 60
         For Each z As Integer In {33, 66}
             B.F.SZei(z, 0) = z & "1020.png" : B.F.SZei(z, 1) = "10" : B.F.SZei(z, 2) = "20"
         Next

@@ -26,9 +26,15 @@ Public Class StammbaumTests
         Assert.DoesNotContain("Zukunft, Zoe", namen)
         Assert.Equal("Berlin", B.F.HolZei("195001011", ";go="))
         Assert.Equal("1980", B.F.HolZei("196001011", ";mi="))
-        Assert.Equal("3", B.F.SZei(1, 1))
+        Assert.Equal(4, B.F.szmax)
+        Assert.Equal({"011020.png", "10", "20"}, {B.F.SZei(1, 0), B.F.SZei(1, 1), B.F.SZei(1, 2)})
         Assert.Equal({"331020.png", "10", "20"}, {B.F.SZei(33, 0), B.F.SZei(33, 1), B.F.SZei(33, 2)})
         Assert.True(B.Liste("ListBox1").Visible And B.Liste("ListBox4").Visible)
+        Dim datei As String = NeuerOrdner() & "/Solo.txt"
+        Schreibe(datei, "193003031;Solo, Sam;go=Bonn;")
+        Ruf(B.F, "holdat", datei)
+        Assert.Equal({"Solo, Sam"}, Eintraege(B.Liste("ListBox2")))
+        Directory.Delete(Path.GetDirectoryName(datei), True)
     End Sub
 
     <Fact>
@@ -83,9 +89,11 @@ Public Class StammbaumTests
 
     <Fact>
     Public Sub Button2_SchreibtBeschreibung()
+        Bild(Baum.Stamm & "/Dokumente/Vorschau/192001011/192001010.jpg")
         B.Personen("Alt, Bernd")
         B.Knopf("Button2").PerformClick()
         Dim seite As String = B.Seite("Personen/Beschreibung/192001011.htm")
+        Assert.Contains("<a href=""../../Dokumente/Vorschau/192001011/192001010.jpg"">" & vbCrLf & "Geburtsurkunde: 1.1.1920</a><br>", seite)
         For Each teil As String In {"1.1.1920<br>", "Köln<br>", "<br>1990", "Getauft am: 10.1.1920",
                                     "Vater<br>", "Adam Alt</a>", "Adoptiv-Vater<br>", "Otto Ur</a>",
                                     "Mutter<br>", "Eva Alt</a>", "Pflegemutter<br>", "Pia Pflege</a>",
@@ -113,12 +121,15 @@ Public Class StammbaumTests
     <Fact>
     Public Sub Button8_SchreibtDokumentenkatalog()
         Directory.CreateDirectory(Baum.Stamm & "/Dokumente/Sammlung")
+        File.WriteAllText(Baum.Stamm & "/Dokumente/Doku/195001011/akte.pdf", "%PDF-1.4")
+        Bild(Baum.Stamm & "/Dokumente/Vorschau/195001011/akte.jpg")
         B.Personen("Alt, Emil")
         B.Knopf("Button8").PerformClick()
         Dim seite As String = B.Seite("Dokumente/Sammlung/195001011.htm")
+        Assert.Contains("<a href=""../Doku/195001011/akte.pdf"">" & vbCrLf & "<img src=""../Vorschau/195001011/akte.jpg"" border=""0"" width=""240"" height=""180""></a>", seite)
         Assert.Contains("<img src=""../Vorschau/195001011/brief.jpg"" border=""0"" width=""240"" height=""180""></a>" & vbCrLf & "<br>Taufschein" & vbCrLf & "<br>1950", seite)
         Assert.Contains("<img src=""../Vorschau/195001011/foto.jpg"" border=""0"" width=""135"" height=""180""></a>" & vbCrLf & "<br>Hochzeit", seite)
-        Assert.Equal("Emil Alt hat 2 Dokumente, diese anzeigen?", B.Text("Button8"))
+        Assert.Equal("Emil Alt hat 3 Dokumente, diese anzeigen?", B.Text("Button8"))
         Assert.Contains("/e," & Baum.Stamm & "/Dokumente/Sammlung/195001011.htm", Aufrufe(B.Log))
     End Sub
 
@@ -132,6 +143,16 @@ Public Class StammbaumTests
         Assert.Contains("Wähle einen der <b>1 Dokumentenkataloge</b>", alle)
         Assert.Equal("1 gespeicherte Dokumentenkataloge", B.Text("Button9"))
         Assert.Contains(Baum.Stamm & "/Dokumente/Sammlung/0-Alle.htm", Aufrufe(B.Log))
+    End Sub
+
+    <Fact>
+    Public Sub Button10_OeffnetAlbumVonCD()
+        Schreibe(Baum.Stamm & "/Alben/195001011-00.htm", "<html>Album</html>")
+        B.Personen("Alt, Emil")
+        B.F.disc = True
+        Klick(B.F, "Button10_Click")
+        Assert.Equal("Familienalbum Emil Alt öffnen", B.Text("Button10"))
+        Assert.Contains("/e," & Baum.Stamm & "/Alben/195001011-00.htm", Aufrufe(B.Log))
     End Sub
 
     <Fact>

@@ -35,9 +35,10 @@ Partial Public Class Form1
         j = 0
         Do While Not EOF(fnr)
             x = LineInput(fnr)
-            ' A line ending in ";" or "~" continues on the next line. Both passes must join lines
-            ' the same way, or the count in DatLst(0) and the stored records go out of step.
-            Do While Strings.Right(x, 1) = ";" Or Strings.Right(x, 1) = "~"
+            ' A line ending in ";" or "~" continues on the next line, if there is one. Both passes
+            ' must join lines the same way, or the count in DatLst(0) and the stored records go out
+            ' of step.
+            Do While (Strings.Right(x, 1) = ";" Or Strings.Right(x, 1) = "~") And Not EOF(fnr)
                 x = x & LineInput(fnr)
             Loop
             If Len(x) > 12 Then
@@ -65,7 +66,7 @@ Partial Public Class Form1
         FileOpen(fnr, Sn, OpenMode.Input)
         Do While Not EOF(fnr)
             x = LineInput(fnr)
-            Do While Strings.Right(x, 1) = ";" Or Strings.Right(x, 1) = "~"
+            Do While (Strings.Right(x, 1) = ";" Or Strings.Right(x, 1) = "~") And Not EOF(fnr)
                 x = x & LineInput(fnr)
             Loop
             If Len(x) > 12 Then
@@ -98,7 +99,7 @@ Partial Public Class Form1
 
             ' Drops the 9-character ident and the separator after it.
             x = Strings.Right(DatLst(j), Len(DatLst(j)) - 10)
-            NamLst(j, 1) = Strings.Left(x, InStr(x, ";") - 1) 'Name, Vorname
+            If InStr(x, ";") > 0 Then NamLst(j, 1) = Strings.Left(x, InStr(x, ";") - 1) Else NamLst(j, 1) = x 'Name, Vorname
             'Doublette pruefen = Identnr kommt mehrfach vor
             If InStr(x, NamLst(j, 0)) > 0 Then
                 MsgBox("Datensatzfehler bei " & NamLst(j, 1) & " / Die Ident-Nr. " & NamLst(j, 0) & " darf nicht wiederholt auftreten!")
@@ -215,8 +216,8 @@ sps:    'Namen in sp vorhanden
         If InStr(sp, vn5, CompareMethod.Binary) > 10 Then
             sp = Strings.Right(sp, Len(sp) - InStr(sp, vn5, CompareMethod.Binary) - 3)
             If InStr(sp, ";", CompareMethod.Binary) > 0 Then sp = Strings.Left(sp, InStr(sp, ";", CompareMethod.Binary) - 1)
-            ' Holds at most 15 parts in Inter(1..15); Inter(0) holds the count as text.
-            ReDim Inter(15)
+            ' Holds one part per slash plus one in Inter(1..); Inter(0) holds the count as text.
+            ReDim Inter(UBound(Split(sp, "/")) + 1)
             idx = 0
             ' Without a slash, the whole value is one part, even when it is empty.
             If InStr(sp, "/", CompareMethod.Binary) = 0 Then
@@ -375,10 +376,13 @@ sps:    'Namen in sp vorhanden
         Dim a As String
         Dim m, n, p, q As Integer
         Dim [byte]() As Byte = New Byte(63) {} 'Byte() als Array definieren
-        ' FileGet positions are 1-based, so position m fills byte index m-1.
+        ' FileGet positions are 1-based, so position m fills byte index m-1. A shorter file
+        ' leaves the rest 0.
         For m = 1 To 64
-            FileGet(i, [byte](m - 1), m) 'Inhalt der Datei byteweise in [byte]() auslesen
+            If m <= LOF(i) Then FileGet(i, [byte](m - 1), m) 'Inhalt der Datei byteweise in [byte]() auslesen
         Next m
+        ' Without the JPEG start bytes 255, 216 the file is no picture, and "0" says so.
+        If [byte](0) <> 255 Or [byte](1) <> 216 Then PicGr = "0"
         a = ""
         For m = 0 To 63
             a = a & LCase(Chr([byte](m)))
@@ -389,14 +393,14 @@ sps:    'Namen in sp vorhanden
         ' 0  1   2   3  4 5 6 7 Y 8 9 10 11 12 13 14 15 16 17 18 19 20   21    22   23  24   25 26
         ' 255 216 255 224 0 16 74 70 73 70 00 01 02 00 00 64 00 64 00 00   255    201 X Y Y X    Exif
         ' *.jpg: habe Bytepaar 255, 216 vorne, dann suche nach EXIF, speichere /256 + Wert
-        If Exif = True Then
+        If Exif = True And PicGr <> "0" Then
             '    0   1   2   3    4 5 6 7  8 9   10 11 12 13 14 15 16 17 18 19 20
             ' -Ex ff  d8  ff  e1 ..  .. ..  E    4  9  0  0  0  0  8  a  0  0  0
             ReDim [byte](1)
-            ' m is also advanced inside the loop, so byte pairs are tested at p, p+2, p+4 and so
-            ' on. p is a 0-based index into the header string but is used here as a 1-based file
-            ' position.
-            For m = p To 1024
+            ' m is also advanced inside the loop, so byte pairs are tested at p-6, p-4 and so on.
+            ' p is the 0-based index of the "f", so the APP1 marker ff e1 that comes before its
+            ' length and "Exif" lies at the 1-based file positions p-6 and p-5.
+            For m = p - 6 To 1024
                 FileGet(i, [byte](0), m)
                 m += 1
                 FileGet(i, [byte](1), m)

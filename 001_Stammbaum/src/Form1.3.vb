@@ -144,10 +144,11 @@ Partial Public Class Form1
 
                         PrintLine(idat, "<a href=" & Chr(34) & "../Doku/" & SelPer & "/" & DLst(dok, 1) & Chr(34) & ">" & DLst(dok, 1) & "</a>")
                         Erg1 = PicGr(DLst(dok, 0))
-                        ' The size text is split at its first "*" into width and height.
-                        pixw = Strings.Left(Erg1, InStr(Erg1, "*") - 1)
-                        pixh = Strings.Right(Erg1, Len(Erg1) - InStr(Erg1, "*"))
                         If Erg1 > "0" Then
+                            ' The size text of a picture is split at its first "*" into width and
+                            ' height.
+                            pixw = Strings.Left(Erg1, InStr(Erg1, "*") - 1)
+                            pixh = Strings.Right(Erg1, Len(Erg1) - InStr(Erg1, "*"))
                             PrintLine(idat, "<br><a href=" & Chr(34) & "../Doku/" & SelPer & "/" & DLst(dok, 1) & Chr(34) & ">")
                             ' Once reached, On Error Resume Next stays in force for the rest of
                             ' this function, so later errors in any loop pass are passed over.
@@ -286,9 +287,9 @@ Partial Public Class Form1
         If teiler > 1 And teiler < 4 Then teiler = 2
         If teiler <= 1 Then teiler = 1
 
-        ' Glyph images are used only when SZei(1,1) exceeds 50. Otherwise each character is put on
-        ' its own line, separated by <br>.
-        If CInt(SZei(1, 1)) > 50 Then
+        ' Glyph images are used only when more than 50 glyph files were found (szmax). Otherwise
+        ' each character is put on its own line, separated by <br>.
+        If szmax > 50 Then
             ' One space is padded in front and three behind. Because of the reversal, the three
             ' trailing spaces are emitted first.
             InText = " " & InText & "   "

@@ -194,7 +194,7 @@ Partial Public Class Form1
                 Case 1
                     PictureBox2.Load(Replace(Aname & "\Personen\Vorschau\200000001\200000001.jpg", "\", "/"))
                 Case Else
-                    PictureBox1.Visible = False
+                    PictureBox2.Visible = False
             End Select
         End If
 

@@ -40,9 +40,9 @@ Partial Public Class Form1
                 Inter(i) = AhnLst1(g + i, 1)
             Next
             PrintLine(hd, "<table border=""1"" width=""1024"" cellPadding=""0"" cellspacing = ""0""><tr>")
-            ' Beyond generation 8 the cells would be too narrow, so all names go into one
+            ' From generation 8 on the cells would be too narrow, so all names go into one
             ' full-width cell as a bracketed list.
-            If gx > 8 Then PrintLine(hd, "<td valign=""top"" align=""center"" width=""1024"" border=""1""><font face=""Arial"" size=""2"">")
+            If gx > 7 Then PrintLine(hd, "<td valign=""top"" align=""center"" width=""1024"" border=""1""><font face=""Arial"" size=""2"">")
             ' This is the cell width for a 1024-pixel row, less one pixel. For example, gx = 2
             ' gives 1024 / 4 - 1 = 255, and gx = 5 gives 31, which matches the fixed widths in
             ' Case 5 to 7.
@@ -144,7 +144,7 @@ Partial Public Class Form1
                         End If
                 End Select
             Next
-            If gx > 8 Then PrintLine(hd, "</font></td>")
+            If gx > 7 Then PrintLine(hd, "</font></td>")
             PrintLine(hd, "</tr></table>")
             g = g + 2 ^ gx
         Loop

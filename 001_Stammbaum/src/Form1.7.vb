@@ -75,7 +75,7 @@ Partial Public Class Form1
         PrintLine(Nr, "</td></font>")
 
         ' Weitere Angaben
-        If HolZei(B11, go) > "" Or HolZei(B11, gn) > "" Or HolZei(B11, td) > "" Or HolZei(B11, vn) > "" Or HolZei(B11, st) > "" Then
+        If HolZei(B11, go) > "" Or HolZei(B11, gn) > "" Or HolZei(B11, td) > "" Or HolZei(B11, vn) > "" Or HolZei(B11, nn) > "" Or HolZei(B11, st) > "" Then
             PrintLine(Nr, "<td width=""180"" align=""center"" valign=""middle""><font face=""Arial"" size=""2"">")
             If HolZei(B11, go) > "" Then
                 ' The birth document preview is named from the first eight characters of the key
@@ -83,6 +83,7 @@ Partial Public Class Form1
                 Eintrag = Strings.Left(B11, 8) + "0.jpg"
                 If Dir(Aname + "\Dokumente\Vorschau\" & B11 & "\" & Eintrag) > "" Then
                     PrintLine(Nr, "<a href=""../../Dokumente/Vorschau/" & B11 & "/" & Eintrag & """>")
+                    PrintLine(Nr, "Geburtsurkunde: " + Datum(B11) + "</a><br>")
                 End If
             End If
 

@@ -31,6 +31,7 @@ Partial Public Class Form1
         Dim j As Integer
         ' NamLst(0, 0) holds the number of entries, which start at row 1; column 1 holds the name
         ' shown in the list.
+        ListBox3.Items.Clear()
         For j = 1 To NamLst(0, 0)
             ListBox3.Items.Add(NamLst(j, 1))
         Next
@@ -142,6 +143,8 @@ Partial Public Class Form1
                 Fname = Aname & "\Alben\" & Person1 & "-00.htm"
                 If Dir(Fname, vbNormal) > " " Then
                     Button10.Text = "Familienalbum " & HolNam(Person1) & " öffnen"
+                    Shell(Environ("SystemRoot") & "\explorer.exe /e," & Chr(34) & _
+                          Fname & Chr(34), AppWinStyle.MaximizedFocus)
                 Else
                     Button10.Text = HolNam(Person1) & " hat kein Familienalbum"
                 End If

@@ -21,7 +21,7 @@ Partial Public Class Form1
     Friend WithEvents Button10 As System.Windows.Forms.Button
     Friend WithEvents ListBox4 As System.Windows.Forms.ListBox
 
-    Public i, stoz, drmax, n, stomax, stmax As Integer
+    Public i, stoz, drmax, n, stomax, stmax, szmax As Integer
     Public DatLst() As String
     Public NamLst(,) As String
     Public st As String
@@ -380,7 +380,7 @@ Partial Public Class Form1
         Next
         n = holdat(Sname)
         ReDim SZei(97, 2)
-        SZei(1, 1) = "0"
+        szmax = 0
         For I As Integer = 0 To 97
             Erg1 = "" : If I < 10 Then Erg1 = Erg1 & "0"
             Erg1 = Erg1 & I
@@ -395,7 +395,7 @@ Partial Public Class Form1
                 SZei(I, 1) = Strings.Left(Erg3, 2)
                 Erg4 = Strings.Left(Erg3, 4)
                 SZei(I, 2) = Strings.Right(Erg4, 2)
-                SZei(1, 1) = CInt(SZei(1, 1)) + 1
+                szmax = szmax + 1
             End If
         Next
 

@@ -156,6 +156,7 @@ Partial Class Form1
         'Button2
         '
         Me.Button2.BackColor = System.Drawing.Color.GreenYellow
+        Me.Button2.Enabled = False
         Me.Button2.Location = New System.Drawing.Point(512, 59)
         Me.Button2.Name = "Button2"
         Me.Button2.Size = New System.Drawing.Size(213, 30)

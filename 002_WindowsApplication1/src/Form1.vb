@@ -58,7 +58,8 @@ Public Class Form1
             MLst(2, 0) = "29"
         End If
         ' February always gets 29 days, so JLst rows 1 to 366 are all filled; every loop over the
-        ' year runs to 366 and relies on that.
+        ' year runs to 366 and relies on that. In a common year the date is not advanced for the
+        ' 29th, so the days from March on keep their weekdays.
         MLst(2, 0) = "29"
         MLst(3, 0) = "31"
         MLst(4, 0) = "30"
@@ -101,9 +102,8 @@ Public Class Form1
         jzahl = 0
         'Starttag:
         Meldg = "31.12." & Now.Year - 1
-        ' The string is converted with the current culture and must read as day.month.year.
         ' Starting on 31 December of the previous year makes the first AddDays land on 1 January.
-        Datum = Meldg
+        Datum = DateSerial(Now.Year - 1, 12, 31)
         'mit erstem des Jahres starten:
         For i = 1 To 12
             'max.Tage ermitteln:
@@ -118,7 +118,7 @@ Public Class Form1
                 'Zaehler um 1:
                 jzahl = jzahl + 1
                 'Datum um 1 Tag hochsetzen:
-                Datum = Datum.AddDays(1)
+                If i <> 2 Or j <> 29 Or Schaltj Then Datum = Datum.AddDays(1)
                 'Tagesbezeichnung ermitteln:
                 Meldg = DLst(Datum.DayOfWeek)
                 Select Case j
@@ -164,10 +164,11 @@ Public Class Form1
                 End
                 Exit Do      'Sicherheitshalber
             Else
-                'Ordner für Stammbaumsuche öffnen:
-                FolderBrowserDialog1.ShowDialog()
-                'Neuen Startorder setzen:
-                Startpfad = FolderBrowserDialog1.SelectedPath
+                'Ordner für Stammbaumsuche öffnen, abgebrochen bleibt der Startordner:
+                If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then
+                    'Neuen Startorder setzen:
+                    Startpfad = FolderBrowserDialog1.SelectedPath
+                End If
                 FolderBrowserDialog1.Dispose()
             End If
         Loop
@@ -289,6 +290,8 @@ Public Class Form1
         Dim i, j As Integer
         'Kein Eintrag gewählt:
         If ListBox1.SelectedIndex < 0 Then Exit Sub
+        'Tageszeile der Jahresliste, keine Datenquelle:
+        If ListBox1.Items.Count > sanz Then Exit Sub
         'Option nach Box2 / nach unten entfällt:
         If ListBox1.SelectedIndex >= 365 Then
             pos = MakeHtml()
@@ -311,9 +314,9 @@ Public Class Form1
             ZStr = LineInput(tnum)
             '.............................
             'Mehrzeiliger Eintrag, mit ; fortgesetzt:
-            While Strings.Right(ZStr, 1) = ";"
-                ' A line ending in ';' continues on the next one and is joined without a
-                ' separator, so the position checks apply to the joined record.
+            While Strings.Right(ZStr, 1) = ";" And Not EOF(tnum)
+                ' A line ending in ';' continues on the next one, if there is one, and is joined
+                ' without a separator, so the position checks apply to the joined record.
                 ZStr = ZStr & LineInput(tnum)
             End While
             '.............................
@@ -372,7 +375,7 @@ Public Class Form1
         Do Until EOF(tnum)
             'Datensatz ab Datum lesen und in Array schreiben:
             ZStr = LineInput(tnum)
-            While Strings.Right(ZStr, 1) = ";"
+            While Strings.Right(ZStr, 1) = ";" And Not EOF(tnum)
                 ZStr = ZStr & LineInput(tnum)
             End While
             StIndx = False
@@ -393,12 +396,12 @@ Public Class Form1
                         PLst(pganz, 1) = JStr       'Unverändert: Geburtsjahr
                         PLst(pganz, 2) = Ident      'Unverändert: ID-Referenz
                         IStr = Strings.Right(ZStr, Len(ZStr) - 10)
-                        ' The name field runs from position 11 to the next ';' and must read
-                        ' "Name, Vorname" with one space after the comma, e.g. "Muster, Erika"
-                        ' becomes "Erika Muster". Without a second ';' or a comma, a length turns
-                        ' negative and Strings.Left throws.
+                        ' The name field runs from position 11 to the next ';', or to the end, and
+                        ' must read "Name, Vorname" with one space after the comma, e.g. "Muster,
+                        ' Erika" becomes "Erika Muster". Without a comma, a length turns negative
+                        ' and Strings.Left throws.
                         pos = InStr(IStr, ";")
-                        IStr = Strings.Left(IStr, pos - 1)
+                        If pos > 0 Then IStr = Strings.Left(IStr, pos - 1)
                         'Name, Vorname:
                         pos = InStr(IStr, ",")
                         'Vorname Name:
@@ -448,6 +451,7 @@ Public Class Form1
         '......................................
         'Ein Datensatz:
         Label1.Text = "Ordner-Info und Geburtstage im Jahreslauf:"
+        Button2.Enabled = True
         ' These two header rows shift the day rows by 2, giving 368 items. Button3 tells this view
         ' from the file list by Count > 3.
         ListBox1.Items.Add("Startpfad = " & Startpfad)
@@ -488,8 +492,8 @@ Public Class Form1
         'Pfad ist: C/ ... /"Stammbaum/Daten/name.txt"
         jzahl = 0
         HDir = DirFetzel(0)
-        'Hauptverzeichnis enthält "Stammbaum" - Dateien:
-        Do While InStr(HDir, "Stammbaum") = 0
+        'Hauptverzeichnis enthält "Stammbaum" - Dateien, sonst der Ordner über dem Baum:
+        Do While InStr(HDir, "Stammbaum") = 0 And jzahl < dirfmax - 3
             jzahl = jzahl + 1
             HDir = HDir & "\" & DirFetzel(jzahl)     'ohne Unterordner Geburtsl.
         Loop
@@ -576,8 +580,8 @@ TextEnd: TextBox2.Text = pos
     Private Function MakeHtml() As Integer
         Dim tnum, i, j, k As Integer
         ' The page goes into HDir, so the relative "./Stammx/..." links resolve from it. HDir,
-        ' BDir and Stammx are set only in Listbox1_Click, so a data file must have been opened
-        ' first.
+        ' BDir and Stammx are set only in Listbox1_Click, so Button2 stays disabled until a data
+        ' file has been opened.
         Dim MName As String = HDir & "\" & TextBox3.Text & ".htm"
         'HTML-Seite viele A-Href-Links
         'Zur freien Verfügung - HTML-Datei:
