@@ -101,7 +101,6 @@ Public Class Form1
         'Zähler Sta:
         jzahl = 0
         'Starttag:
-        Meldg = "31.12." & Now.Year - 1
         ' Starting on 31 December of the previous year makes the first AddDays land on 1 January.
         Datum = DateSerial(Now.Year - 1, 12, 31)
         'mit erstem des Jahres starten:
