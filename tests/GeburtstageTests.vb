@@ -1,4 +1,4 @@
-''' <summary>Geburtstage (002): each test starts the form inside its own family-tree main folder.</summary>
+''' <summary>Geburtstage: each test starts the form inside its own family-tree main folder.</summary>
 Public Class GeburtstageTests
     Implements IDisposable
 

@@ -1,4 +1,4 @@
-''' <summary>Stammbaum (001): the rules that the jobs rest on, on the tree that Baum writes.</summary>
+''' <summary>Stammbaum: the rules that the jobs rest on, on the tree that Baum writes.</summary>
 Public Class StammbaumRegeln
     Inherits MitBaum
 

@@ -1,4 +1,4 @@
-''' <summary>Stammbaum (001): one test a job, through Form1 as the program starts it.</summary>
+''' <summary>Stammbaum: one test a job, through Form1 as the program starts it.</summary>
 Public Class StammbaumTests
     Inherits MitBaum
 
