@@ -15,7 +15,6 @@ Partial Public Class Form1
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         Dim dt, m As String
         Dim y As Integer
-        Dim pp() As Process
 
         ' Seeding Person2 with row 1 lets the While test pass on the first pass. If that row is
         ' not a 9-character ID, nothing is listed and n stays 0.
@@ -86,7 +85,7 @@ Partial Public Class Form1
                     PrintLine(y, "</a></td></font>")
 
                     ' Starts a new table row after every 12 cells.
-                    If ((n) Mod 12) = 0 Then
+                    If n Mod 12 = 0 Then
                         PrintLine(y, "</tr><tr>")
                     End If
 
@@ -111,7 +110,6 @@ Partial Public Class Form1
         PictureBox1.Visible = False
         PictureBox2.Visible = False
 
-        pp = Process.GetProcesses
         If Dir(m, FileAttribute.Normal) > "" Then
             ' The /e, switch opens Explorer with the folder tree shown.
             Shell(Environ("SystemRoot") & "\explorer.exe /e,""" & m & """", AppWinStyle.MaximizedFocus)
@@ -187,7 +185,7 @@ Partial Public Class Form1
                     PrintLine(y, NamLst(n, 2))
                     PrintLine(y, "</a></td></font>")
 
-                    If ((n) Mod 12) = 0 Then
+                    If n Mod 12 = 0 Then
                         PrintLine(y, "</tr><tr>")
                     End If
 

@@ -191,7 +191,6 @@ sps2:
             End If
         End If
         anz = [In]
-        Exit Function
     End Function
     '$$$$$$$$$$$$$$$$$$$  HolMul() Suchen,  $$$$$$$$$$$$$$$$$$$$$
     '*************************************************
@@ -239,8 +238,7 @@ sps:    'Namen in sp vorhanden
             ' Multi keeps the result. Inter is reset afterwards, so callers must read
             ' Multi(0..HolMul).
             ReDim Multi(HolMul)
-            Dim j As Integer = 0
-            For idx = j To HolMul
+            For idx = 0 To HolMul
                 Multi(idx) = Inter(idx)
             Next
         Else
@@ -251,7 +249,6 @@ sps:    'Namen in sp vorhanden
         End If
         ReDim Inter(1)
         Inter(0) = "0"
-        Exit Function
     End Function
     '***************************************************************************************
     Private Function AktDok(ByVal Dokverz As String, ByVal Sammverz As String) As String

@@ -58,14 +58,14 @@ Partial Public Class Form1
             If Not Drv.Name = "A:\" _
             And Not Drv.Name = "B:\" _
             And Drv.IsReady Then
-                ' DriveType 4 is Network, so network drives are left out, along with floppy drive
-                ' letters and volumes labelled "Recover".
-                If Not CStr(Drv.DriveType) = "4" Then
+                ' Network drives are left out, along with floppy drive letters and volumes labelled
+                ' "Recover".
+                If Not Drv.DriveType = DriveType.Network Then
                     If Not Drv.VolumeLabel = "Recover" Then
                         drmax = drmax + 1
                         ' ListBox1 and ListBox2 serve only as growable scratch lists here. They
                         ' are copied into DrFeld and cleared before anything is shown.
-                        ListBox1.Items.Add(Drv.Name.ToString())
+                        ListBox1.Items.Add(Drv.Name)
                         ListBox2.Items.Add(Drv.DriveType.ToString())
                     End If
                 End If

@@ -33,7 +33,7 @@ Public Class Form1
     'Ereignis laden:
     Private Sub Form1_Load(ByVal sender As System.Object, _
                            ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim i, j, k As Integer
+        Dim i, j As Integer
         'Jahr festlegen und auf Schaltjahr testen:
         ijahr = Now.Year Mod 4
         If ijahr = 0 Then
