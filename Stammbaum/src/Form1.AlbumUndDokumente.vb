@@ -124,13 +124,13 @@ Partial Public Class Form1
             End If
             Erg2 = AktDok(Fname, Lname)
         Else
-            MsgBox("Das Verzeichnis " & Fname & " fehlt!" & Chr(13) & Chr(10) & _
+            MsgBox("Das Verzeichnis " & Fname & " fehlt!" & NL & _
                    "Keine Dokumente vorhanden!")
         End If
         ButtonsOn(True)
     End Sub
 #End Region
-#Region " Buttton 10 "
+#Region " Button 10 "
     Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click
         ButtonsOn(False)
         If Person1 > "" Then

@@ -164,7 +164,7 @@ Public Class Form1
                 Exit Do      'Sicherheitshalber
             Else
                 'Ordner für Stammbaumsuche öffnen, abgebrochen bleibt der Startordner:
-                If FolderBrowserDialog1.ShowDialog() = DialogResult.OK Then
+                If FolderBrowserDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     'Neuen Startorder setzen:
                     Startpfad = FolderBrowserDialog1.SelectedPath
                 End If
