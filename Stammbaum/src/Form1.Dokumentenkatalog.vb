@@ -6,7 +6,6 @@ Partial Public Class Form1
     Public j As Integer
     Public dmax As Integer
     Public DLst(,) As String
-    Public SelPer As String
 
     Private Function DokKat(ByVal SelPer As String) As Integer
 

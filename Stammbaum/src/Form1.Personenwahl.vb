@@ -16,9 +16,6 @@ Partial Public Class Form1
     Public Sebild As Boolean
     Public partmax, hdmax As Integer
     Public PartLst(,) As String
-    ' Entries are nnnnnnnnn  or   ;   separated
-    ' entries nnnnnnnnnn   or  ;   separated
-    Public Eltern() As String
 
     Public AhnLst1(,) As String
     Public AhnLst2(,) As String

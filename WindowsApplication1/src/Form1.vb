@@ -4,13 +4,12 @@
 ''' the page from PLst and JLst.
 ''' </summary>
 Public Class Form1
-    Public Erg, Meldg, DStr, Ident, JStr, MStr, MMStr, MPStr, TStr, NStr, NL, BName As String
+    Public Meldg, Ident, JStr, MStr, MMStr, MPStr, NStr, NL, BName As String
     Public BDir, HDir As String
-    Public IStr, Tname, Laufwerk, Startpfad, StName, Stammx, ZStr As String
+    Public IStr, Tname, Startpfad, StName, Stammx, ZStr As String
     Public Antwort As MsgBoxResult
     Public ujahr, ijahr, ojahr, gjahr As Integer
     Public jzahl, mzahl, pganz, pfanz, pos, sanz, tnum As Integer
-    Public pindex As Long
     Public Datum As Date
     Public Schaltj As Boolean
     Public StIndx As Boolean
@@ -172,10 +171,10 @@ Public Class Form1
             End If
         Loop
         sanz = ListBox1.Items.Count
-        ' Row 0 is reserved. Rows 1 to sanz keep the found paths in the same order as the list,
+        ' Row 0 holds the count. Rows 1 to sanz keep the found paths in the same order as the list,
         ' which Listbox1_Click relies on.
         ReDim StLst(sanz, 1)
-        StLst(0, 0) = "GInt(sanz)"
+        StLst(0, 0) = sanz
         StLst(0, 1) = ""
         'Feld StLst mit Stammbaumtexten füllen:
         For i = 1 To sanz
@@ -257,7 +256,7 @@ Public Class Form1
         Loop
         sanz = ListBox1.Items.Count
         ReDim StLst(sanz, 1)
-        StLst(0, 0) = "GInt(sanz)"
+        StLst(0, 0) = sanz
         StLst(0, 1) = ""
         'Feld StLst mit Stammbaumtexten füllen:
         For i = 1 To sanz
