@@ -1,8 +1,3 @@
-Imports System.Runtime.InteropServices.Marshal
-Imports System.Security.Permissions
-Imports Microsoft.Win32
-Imports System.Drawing.Printing
-Imports System.Drawing
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
